@@ -51,6 +51,7 @@ Module 共通
     '＊ReadDataのSTARTからSIZEバイトを、1行16バイトでログにダンプ表示する
     '******************************************************************************************
     Public Sub ダンプ表示2(ByVal START As Integer, ByVal SIZE As Integer)
+        LIST1.BeginUpdate()
         For 行 As Integer = START To START + SIZE - 1 Step 16
             Dim 数値 As String = ""
             Dim 文字 As String = ""
@@ -60,6 +61,7 @@ Module 共通
             Next
             LIST_MSG(行.ToString("X8") & " : " & 数値.PadRight(48) & ": " & 文字)
         Next
+        LIST1.EndUpdate()
     End Sub
 
     '******************************************************************************************
