@@ -1,6 +1,3 @@
-Option Strict On
-Option Explicit On
-
 Namespace My.Resources
 
     '厳密に型指定されたリソース クラスです。ローカライズされた文字列などを検索するために使用されます。
