@@ -1,6 +1,10 @@
 ' Stand-in for the PIC32 USB board ("カメレオン") and its driver DLL, which are a device that is not
 ' here. It carries out the program's requests on a cartridge made of two files:
-'   VB_CART_ROM   the ROM image (no variable, or no such file: no board is connected)
+'   VB_CART_ROM   the ROM image (no variable, or no such file: no board is connected). It is the
+'                 cartridge in the slot: a ROM read command answers from the file as it is now,
+'                 reading it again when its write time has changed since it was last read, so a
+'                 cartridge can be exchanged while connected; between commands the image stays in
+'                 memory.
 '   VB_CART_SRAM  the save RAM (created when first written; bytes never written read as &HFF)
 ' Every request is one packet whose first byte says what it is (see the constants below).
 Public Module PIC32USB
@@ -16,6 +20,8 @@ Public Module PIC32USB
     Private Const コマンド_SRAM読込 As Byte = &H61
     Private Const コマンド_SRAM書込 As Byte = &H62
 
+    Private ROMファイル As String
+    Private ROM時刻 As Date
     Private ROM() As Byte
     Private SRAMファイル As String
     Private 入出力ポート As Byte
@@ -26,11 +32,11 @@ Public Module PIC32USB
     Private 書込数 As Integer
 
     Public Function DLL_USB_INIT(ByRef HANDLE As Integer, ByVal FW() As Byte, ByVal DATA() As Byte) As Integer
-        Dim ROMファイル As String = Environment.GetEnvironmentVariable("VB_CART_ROM")
+        ROMファイル = Environment.GetEnvironmentVariable("VB_CART_ROM")
         If String.IsNullOrEmpty(ROMファイル) OrElse Not IO.File.Exists(ROMファイル) Then
             Return 1
         End If
-        ROM = IO.File.ReadAllBytes(ROMファイル)
+        ROM読込()
         SRAMファイル = Environment.GetEnvironmentVariable("VB_CART_SRAM")
         HANDLE = 1
         Return 0
@@ -79,6 +85,7 @@ Public Module PIC32USB
         応答位置 = 0
         Select Case BUF(1)
             Case コマンド_ROM読込
+                If IO.File.GetLastWriteTimeUtc(ROMファイル) <> ROM時刻 Then ROM読込()
                 ' The address counts words; past the image's end it wraps as a cartridge does.
                 For i = 0 To COUNT - 1
                     応答(i) = ROM(CInt(((CLng(アドレス) + i) * 2 + BUF(6)) Mod ROM.Length))
@@ -89,6 +96,12 @@ Public Module PIC32USB
             Case コマンド_SRAM書込
                 書込数 = COUNT
         End Select
+    End Sub
+
+    ' Reads the image of the cartridge now in the slot, and the write time of its file.
+    Private Sub ROM読込()
+        ROM時刻 = IO.File.GetLastWriteTimeUtc(ROMファイル)
+        ROM = IO.File.ReadAllBytes(ROMファイル)
     End Sub
 
     ' Stores the data of the write command just sent at the address set, in the save RAM file.

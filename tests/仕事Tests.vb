@@ -151,6 +151,11 @@ Public Class 仕事Tests
         Assert.False(F.GroupBox_RAM.Enabled)
         Assert.True(F.Button_ROM情報取得.Enabled)
         Assert.Contains("⑥「ROM情報取得」をクリックします。", ログ())
+
+        カートリッジ("MARIO'S TENNIS", "VMTJ")      'another cartridge put in while connected
+        F.Button_ROM情報取得.PerformClick()
+        Assert.Equal("Mario's Tennis", F.VB_TITLE.Text)
+        Assert.Equal("4 Mbit", F.VB_ROM_SIZE.Text)
     End Sub
 
     <Fact>
