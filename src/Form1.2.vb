@@ -40,8 +40,8 @@ Public Class ROM吸い出し
         ADDR = CInt("&H" & TextBox_ADDR.Text)
 
         ' The read counts and addresses in 2-byte units, so ADDR &H1000 becomes &H800.
-        DATA_SIZE = SIZE / 2
-        ADDR_SIZE = ADDR / 2
+        DATA_SIZE = SIZE \ 2
+        ADDR_SIZE = ADDR \ 2
 
         ReDim Temp_DATA1(DATA_SIZE - 1)
         ReDim Temp_DATA2(DATA_SIZE - 1)
@@ -115,7 +115,8 @@ Public Class ROM吸い出し
         Dim addr As Integer
         Dim size As Integer
 
-        ' This button reads the size from TextBox2 and the address from TextBox1.
+        ' VB_ROM_READ takes the size first, so the left box (TextBox2) gives the address and the
+        ' right one (TextBox1) the size, as in the top row.
         size = CInt("&H" & TextBox2.Text)
         addr = CInt("&H" & TextBox1.Text)
 
