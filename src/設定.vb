@@ -3,7 +3,7 @@ Public Class 設定
     ''' If no flag in a group is True, the designer defaults stay checked: ROM title naming and
     ''' medium speed. If several are True, the first one tested wins.
     ''' </summary>
-    Private Sub EEP書込み設定_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub 設定_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '保存ファイル名の設定
         If (My.Settings.TITLE = True) Then
             RadioButton_TITLE.Checked = True 'タイトル
@@ -24,7 +24,7 @@ Public Class 設定
     ''' Each group is saved as exactly one True flag, so the next Load finds a single match in that
     ''' group.
     ''' </summary>
-    Private Sub EEP書込み設定_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub 設定_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         '保存ファイル名の設定
         If (RadioButton_TITLE.Checked = True) Then
             My.Settings.TITLE = True
