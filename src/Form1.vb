@@ -116,7 +116,7 @@ Public Class Form1
             オープンＳＷ = 1
 
             PIC32接続_Menu.Enabled = False
-            PI32切断_Menu.Enabled = True
+            PIC32切断_Menu.Enabled = True
             GroupBox_ROM情報.Enabled = True
 
             LIST_MSG("ＰＩＣ３２ＵＳＢ装置使用出来ます")
@@ -141,7 +141,7 @@ Public Class Form1
     '******************************************************************************************
     '＊ＰＩＣ３２ＵＳＢ装置の切断（クローズ）処理  （ＰＩＣ３２切断ボタン）
     '******************************************************************************************
-    Private Sub PI32切断ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PI32切断_Menu.Click
+    Private Sub PIC32切断ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PIC32切断_Menu.Click
         Dim ERR_ret_CLOSE As Integer
 
         'オープンされていなかった場合は、処理を行わない
@@ -160,7 +160,7 @@ Public Class Form1
             オープンＳＷ = 0
 
             PIC32接続_Menu.Enabled = True
-            PI32切断_Menu.Enabled = False
+            PIC32切断_Menu.Enabled = False
 
             '▼クリア処理を行う
             Call クリア()
@@ -510,7 +510,7 @@ Public Class Form1
         Button_ROM吸い出し.Enabled = False
         GroupBox_RAM.Enabled = False
         Button_カートリッジ交換.Enabled = False
-        PI32切断_Menu.Enabled = False
+        PIC32切断_Menu.Enabled = False
 
         LIST_MSG("ROM：吸い出し開始")
         LIST_COLOR(Color.Blue)
@@ -574,7 +574,7 @@ Public Class Form1
         Button_ROM吸い出し.Enabled = True
         GroupBox_RAM.Enabled = True
         Button_カートリッジ交換.Enabled = True
-        PI32切断_Menu.Enabled = True
+        PIC32切断_Menu.Enabled = True
 
         ポート入力()
 
@@ -620,7 +620,7 @@ Public Class Form1
         GroupBox_ROM.Enabled = False
 
         Button_カートリッジ交換.Enabled = False
-        PI32切断_Menu.Enabled = False
+        PIC32切断_Menu.Enabled = False
 
 
         LIST_MSG("RAM：読込開始")
@@ -697,7 +697,7 @@ Public Class Form1
         Button_RAM書込.Enabled = True
         GroupBox_ROM.Enabled = True
         Button_カートリッジ交換.Enabled = True
-        PI32切断_Menu.Enabled = True
+        PIC32切断_Menu.Enabled = True
         ポート入力()
 
     End Sub
@@ -734,7 +734,7 @@ Public Class Form1
         Button_RAM書込.Enabled = False
         GroupBox_ROM.Enabled = False
         Button_カートリッジ交換.Enabled = False
-        PI32切断_Menu.Enabled = False
+        PIC32切断_Menu.Enabled = False
 
         ' On a cancelled or failed open, every control disabled above is re-enabled. The two lists
         ' must stay the same.
@@ -744,7 +744,7 @@ Public Class Form1
             Button_RAM書込.Enabled = True
             GroupBox_ROM.Enabled = True
             Button_カートリッジ交換.Enabled = True
-            PI32切断_Menu.Enabled = True
+            PIC32切断_Menu.Enabled = True
             Exit Sub
         End If
 
@@ -790,7 +790,7 @@ Public Class Form1
         Button_RAM書込.Enabled = True
         GroupBox_ROM.Enabled = True
         Button_カートリッジ交換.Enabled = True
-        PI32切断_Menu.Enabled = True
+        PIC32切断_Menu.Enabled = True
         ポート入力()
 
     End Sub

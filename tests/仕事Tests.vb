@@ -37,12 +37,12 @@ Public Class 仕事Tests
     <Fact>
     Public Sub PIC32切断()
         ' Disabled while nothing is open; the handler still refuses.
-        F.PI32切断_Menu.Enabled = True
-        F.PI32切断_Menu.PerformClick()
+        F.PIC32切断_Menu.Enabled = True
+        F.PIC32切断_Menu.PerformClick()
         Assert.Equal("ＰＩＣ３２ＵＳＢ装置は使用中ではありません", ログ()(0))
 
         接続して情報取得()
-        F.PI32切断_Menu.PerformClick()
+        F.PIC32切断_Menu.PerformClick()
         Assert.Contains("ＰＩＣ３２ＵＳＢ装置使用を終了しました。", ログ())
         Assert.Equal(0, オープンＳＷ)
         Assert.Equal("----", F.VB_TITLE.Text)
@@ -72,7 +72,7 @@ Public Class 仕事Tests
         Assert.Equal(0, F.ComboBox_ROM_SIZE.SelectedIndex)
 
         カートリッジ("TELEROBOXER", "XTBJ")
-        F.PI32切断_Menu.PerformClick()
+        F.PIC32切断_Menu.PerformClick()
         接続して情報取得()
         Assert.Contains("ROM情報が取得できません。", ログ())
         Assert.Equal("----", F.VB_TITLE.Text)
