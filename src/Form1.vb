@@ -766,7 +766,7 @@ Public Class Form1
         Dim CRC32_READ_2 As String
 
         If (ff = 1) Then
-            VB_SRAM_WHITE(saizu, True)
+            VB_SRAM_WRITE(saizu, True)
             LIST_MSG("RAM：書込確認中")
             Application.DoEvents()
             VB_SRAM_READ(saizu, True)

@@ -120,7 +120,7 @@ Module カメレオン
     '******************************************************************************************
     '＊SRAM書込　WriteData(0)～WriteData(SIZE - 1)をSRAMに書込む（書込中SWは書込み中1）
     '******************************************************************************************
-    Public Sub VB_SRAM_WHITE(ByVal SIZE As Integer, ByVal PROGRESS As Boolean)
+    Public Sub VB_SRAM_WRITE(ByVal SIZE As Integer, ByVal PROGRESS As Boolean)
         書込中SW = 1
         ブロック転送(SIZE, &H400, PROGRESS,
             Sub(OFFSET, 長さ)
