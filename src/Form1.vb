@@ -362,8 +362,8 @@ Public Class Form1
             ' Each database line must have at least eight comma fields. Field 0 is never read, and
             ' a shorter line throws here, which this method does not catch.
             Dim DB_CRC = VB_SPLIT2(1)
-            Dim DBGomi = VB_SPLIT2(2)
-            Dim Db_TITLE = VB_SPLIT2(3)
+            Dim DB_TITLE = VB_SPLIT2(2)
+            Dim DB_ROM_TITLE = VB_SPLIT2(3)
 
             Dim DB_RTS_ASC = VB_SPLIT2(4)
             Dim DB_HINBAN = VB_SPLIT2(5)
@@ -377,21 +377,21 @@ Public Class Form1
 
             ' Title, product code and that byte must all match exactly. The first matching line
             ' wins and ends the search, so a later duplicate is never reached.
-            If (DATA_TITLE = Db_TITLE) Then
+            If (DATA_TITLE = DB_ROM_TITLE) Then
                 If (DATA_HINBAN = DB_HINBAN) Then
                     If DATA_RTS = DB_RTS Then
                         DB_CRC_STR = DB_CRC
-                        VB_TITLE.Text = DBGomi
-                        VB_ROM_TITLE.Text = Db_TITLE
+                        VB_TITLE.Text = DB_TITLE
+                        VB_ROM_TITLE.Text = DB_ROM_TITLE
                         VB_ROM_SIZE.Text = DB_ROM_SIZE & " Mbit"
                         If (DB_RAM_SIZE = "-") Then
                             VB_RAM_SIZE.Text = DB_RAM_SIZE
                         Else
-                            Dim Ram_Mbit As Integer          'Kbyte単位
-                            Ram_Mbit = Convert.ToInt32(DB_RAM_SIZE)
+                            Dim Ram_Kbyte As Integer         'Kbyte単位
+                            Ram_Kbyte = Convert.ToInt32(DB_RAM_SIZE)
                             ' The database holds RAM size in Kbyte, shown here in Kbit: "32"
                             ' becomes "256 Kbit".
-                            VB_RAM_SIZE.Text = Ram_Mbit * 8 & " Kbit"
+                            VB_RAM_SIZE.Text = Ram_Kbyte * 8 & " Kbit"
                         End If
 
 
