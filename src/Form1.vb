@@ -84,7 +84,6 @@ Public Class Form1
         Dim ERR_ret_INIT As Integer
         Dim DATA(16) As Byte
         Dim time As String
-        Dim i As Integer
 
         ' Four digits of minutes and seconds. Each becomes one byte, so 07:42 gives 0, 7, 4, 2,
         ' then a 0 in DATA(4). Elements 5 to 16 stay 0.
@@ -134,8 +133,7 @@ Public Class Form1
 
         カメレオン初期設定()
 
-        i = &HF1
-        カメレオン入出力ポート設定(i)
+        ポート入力()
 
     End Sub
     '******************************************************************************************
@@ -585,8 +583,6 @@ Public Class Form1
     '******************************************************************************************
     Private Sub Button_RAM読込_Click(sender As Object, e As EventArgs) Handles Button_RAM読込.Click
 
-        Dim ReadBuf(&H40) As Byte
-
         Dim ERR_ret As Boolean
         Dim MSG_BOX_RET As Integer
         Dim CRC32_READ_1 As String = ""
@@ -706,8 +702,6 @@ Public Class Form1
     '＊RAM書込 ボタン処理
     '******************************************************************************************
     Private Sub Button_RAM書込_Click(sender As Object, e As EventArgs) Handles Button_RAM書込.Click
-
-        Dim WriteBuf(&H40) As Byte
 
         Dim saizu As Integer
         Dim ff As Integer
