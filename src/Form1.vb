@@ -545,13 +545,13 @@ Public Class Form1
         LIST_COLOR(Color.Blue)
         LIST_MSG("")
 
-        ' 6 is the Yes result, so with no mismatch the save goes ahead without asking.
-        MSG_BOX_RET = &H6  '6=Yes 7=No
+        ' With no mismatch the save goes ahead without asking.
+        MSG_BOX_RET = MsgBoxResult.Yes
 
         If (ret = False) Then
             MSG_BOX_RET = MsgBox("CRC32不一致です。" & vbCrLf & "保存しますか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "CRC32不一致")
         End If
-        If (MSG_BOX_RET = &H6) Then
+        If (MSG_BOX_RET = MsgBoxResult.Yes) Then
 
             ' Stays empty in manual mode, so no name is offered for the save.
             Dim ファイル名 As String = ""
@@ -664,12 +664,12 @@ Public Class Form1
 
         ' With saving off, a mismatch is only logged and nothing is asked.
         If (SAVE.Checked = True) Then
-            MSG_BOX_RET = &H6  '6=Yes 7=No
+            MSG_BOX_RET = MsgBoxResult.Yes
 
             If (ERR_ret) Then
                 MSG_BOX_RET = MsgBox("CRC32不一致です。" & vbCrLf & "保存しますか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "CRC32不一致")
             End If
-            If (MSG_BOX_RET = &H6) Then
+            If (MSG_BOX_RET = MsgBoxResult.Yes) Then
 
                 Dim ファイル名 As String = ""
 
