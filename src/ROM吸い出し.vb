@@ -33,7 +33,6 @@ Public Class ROM吸い出し
         Dim ADDR_SIZE As Integer
         Dim Temp_DATA1() As Byte
         Dim Temp_DATA2() As Byte
-        Dim BUF() As Byte
         Dim index As Integer
 
         SIZE = CInt("&H" & TextBox_SIZE.Text)
@@ -45,7 +44,6 @@ Public Class ROM吸い出し
 
         ReDim Temp_DATA1(DATA_SIZE - 1)
         ReDim Temp_DATA2(DATA_SIZE - 1)
-        ReDim BUF(SIZE - 1)
         ReDim ReadData(SIZE - 1)
 
         プログレスバー設定1(0, SIZE - 1)
@@ -94,12 +92,10 @@ Public Class ROM吸い出し
         'データ自信作成
         For index = 0 To DATA_SIZE - 1
             ' The upper-half read fills the even bytes and the lower-half read fills the odd
-            ' bytes, so index 3 lands in BUF(6) and BUF(7).
-            BUF(index * 2) = Temp_DATA1(index)
-            BUF(index * 2 + 1) = Temp_DATA2(index)
+            ' bytes, so index 3 lands in ReadData(6) and ReadData(7).
+            ReadData(index * 2) = Temp_DATA1(index)
+            ReadData(index * 2 + 1) = Temp_DATA2(index)
         Next
-
-        Array.Copy(BUF, 0, ReadData, 0, SIZE)
 
 
         ダンプ表示2(0, SIZE)
@@ -115,12 +111,12 @@ Public Class ROM吸い出し
         Dim addr As Integer
         Dim size As Integer
 
-        ' VB_ROM_READ takes the size first, so the left box (TextBox2) gives the address and the
-        ' right one (TextBox1) the size, as in the top row.
-        size = CInt("&H" & TextBox2.Text)
-        addr = CInt("&H" & TextBox1.Text)
+        ' The left box (TextBox2) gives the address and the right one (TextBox1) the size, as in
+        ' the top row.
+        addr = CInt("&H" & TextBox2.Text)
+        size = CInt("&H" & TextBox1.Text)
 
-        VB_ROM_READ(addr, size, True)
+        VB_ROM_READ(size, addr, True)
 
         'NOTE:ファイル名用サブルーチン内で直接入力、ファイル形式選択
         ファイル保存(ReadData, "", "")
