@@ -1,6 +1,6 @@
 Imports VB吸い出し2_PIC32
 
-' The rules that the jobs rest on: CRC32, header text, and the cartridge database.
+' The rules that the buttons rest on: CRC32, header text, and the cartridge database.
 Public Class 規則Tests
     Inherits 画面
 

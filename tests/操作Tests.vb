@@ -1,8 +1,8 @@
 Imports VB吸い出し2_PIC32
 Imports 設定値 = VB吸い出し2_PIC32.My.MySettings
 
-' One test a job, each through Form1 as the program starts it.
-Public Class 仕事Tests
+' One test for each thing a user does, each through Form1 as the program starts it.
+Public Class 操作Tests
     Inherits 画面
 
     <Fact>
